@@ -75,6 +75,18 @@ Namespace My
                 Me("Version") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.UserScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+        Public Property V6Servername() As String
+            Get
+                Return CType(Me("V6Servername"),String)
+            End Get
+            Set
+                Me("V6Servername") = value
+            End Set
+        End Property
     End Class
 End Namespace
 
