@@ -23,6 +23,29 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ChoosingAMeetStoresItsFileAndOpensTheMainForm()
+        Dim folder As String = NewFolder()
+        Dim meet As String = CreateMeet(Path.Combine(folder, "swim01.mdb"))
+        EntryChecker.My.Settings.ResultFile = folder
+
+        Dim form As New frmSelectMDB()
+        form.Show()
+        form.btnClose.PerformClick()
+        Assert.Equal(meet, EntryChecker.My.Settings.ResultDataFileName)
+        Assert.True(form.IsDisposed)
+        Dim main As MainForm = Application.OpenForms.OfType(Of MainForm)().Single()
+        Assert.Equal("第10回市民水泳大会", main.lbl大会名.Text)
+        main.Close()
+
+        EntryChecker.My.Settings.ResultFile = NewFolder()
+        Dim empty As New frmSelectMDB()
+        empty.Show()
+        empty.btnClose.PerformClick()
+        Assert.True(empty.IsDisposed)
+        Assert.Empty(Application.OpenForms.OfType(Of MainForm)())
+    End Sub
+
+    <Fact>
     Public Sub MainFormShowsTheChosenMeetAndTheVersion()
         EntryChecker.My.Settings.ResultDataFileName = SampleMeet()
 
