@@ -4,24 +4,10 @@ Imports ClosedXML.Excel
 Public Class ExcelExporterTests
     Private Shared ReadOnly HeaderColor As XLColor = XLColor.FromArgb(102, 126, 234)
 
-    Private Shared Function Export(hasClass As Boolean, organizations As DataTable, db As DatabaseManager) As XLWorkbook
-        Dim fileName As String = Path.Combine(NewFolder(), "check.xlsx")
-        Using exporter As New ExcelExporter("大会", hasClass)
-            Dim entries As New DataView(db.GetEntries())
-            Dim relays As New DataView(db.GetRelays())
-            Dim athletes As New DataView(db.GetAthletes())
-            For Each org As DataRow In organizations.Rows
-                exporter.CreateSheet(org, entries, relays, athletes)
-            Next
-            exporter.SaveAs(fileName)
-        End Using
-        Return New XLWorkbook(fileName)
-    End Function
-
     <Fact>
     Public Sub WithoutClassesTablesStopAtColumnSixAndRelaysAtFour()
         Dim db As New DatabaseManager(SampleMeet())
-        Using book As XLWorkbook = Export(False, db.GetOrganizations(), db)
+        Using book As XLWorkbook = ExportWorkbook(False, db.GetOrganizations(), db)
             Dim sheet As IXLWorksheet = book.Worksheet(1)
             Assert.Empty(sheet.Column(7).CellsUsed())
             Assert.Equal("ｴﾝﾄﾘｰﾀｲﾑ", sheet.Cell(6, 6).GetString())
@@ -41,19 +27,13 @@ Public Class ExcelExporterTests
         organizations.Columns.Add("所属名")
         organizations.Rows.Add("A01", "青空スイミング")
         organizations.Rows.Add("A02", "青空スイミング")
-        Using book As XLWorkbook = Export(True, organizations, db)
+        Using book As XLWorkbook = ExportWorkbook(True, organizations, db)
             Assert.Equal({"青空スイミング", "青空スイミング_"}, book.Worksheets.Select(Function(sheet) sheet.Name))
         End Using
     End Sub
 End Class
 
 Public Class HtmlExporterTests
-    Private Shared Sub Export(hasClass As Boolean, meet As String, folder As String)
-        Dim db As New DatabaseManager(meet)
-        Dim exporter As New HtmlExporter("大会", hasClass)
-        exporter.Export(db.GetOrganizations(), New DataView(db.GetEntries()), New DataView(db.GetRelays()), New DataView(db.GetAthletes()), folder)
-    End Sub
-
     <Fact>
     Public Sub AnEmptyOrMissingClubTableThrowsBeforeAnyFileIsWritten()
         Dim folder As String = NewFolder()
@@ -66,8 +46,7 @@ Public Class HtmlExporterTests
 
     <Fact>
     Public Sub TextFromTheDatabaseIsEncoded()
-        Dim folder As String = NewFolder()
-        Export(True, CreateMeet(Path.Combine(NewFolder(), "swim01.mdb"), "UPDATE 選手マスター SET 所属名称１ = '<b>青空&</b>', 氏名 = '<i>太郎</i>' WHERE 選手番号 = 1"), folder)
+        Dim folder As String = ExportHtml(True, CreateMeet(Path.Combine(NewFolder(), "swim01.mdb"), "UPDATE 選手マスター SET 所属名称１ = '<b>青空&</b>', 氏名 = '<i>太郎</i>' WHERE 選手番号 = 1"))
         Dim page As String = File.ReadAllText(Path.Combine(folder, "A01.html"))
         Assert.DoesNotContain("<b>", page)
         Assert.DoesNotContain("<i>", page)
@@ -77,8 +56,7 @@ Public Class HtmlExporterTests
 
     <Fact>
     Public Sub WithoutClassesNoClassColumnIsWritten()
-        Dim folder As String = NewFolder()
-        Export(False, SampleMeet(), folder)
+        Dim folder As String = ExportHtml(False, SampleMeet())
         Dim page As String = WebUtility.HtmlDecode(File.ReadAllText(Path.Combine(folder, "A01.html")))
         Assert.DoesNotContain("<th>クラス</th>", page)
         Assert.DoesNotContain("中学生の部", page)

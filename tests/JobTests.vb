@@ -61,18 +61,7 @@ Public Class JobTests
     <Fact>
     Public Sub ExcelWorkbookHasOneSheetPerClubWithItsSections()
         Dim db As New DatabaseManager(SampleMeet())
-        Dim fileName As String = Path.Combine(NewFolder(), "check.xlsx")
-        Using exporter As New ExcelExporter("第10回市民水泳大会", True)
-            Dim entries As New DataView(db.GetEntries())
-            Dim relays As New DataView(db.GetRelays())
-            Dim athletes As New DataView(db.GetAthletes())
-            For Each org As DataRow In db.GetOrganizations().Rows
-                exporter.CreateSheet(org, entries, relays, athletes)
-            Next
-            exporter.SaveAs(fileName)
-        End Using
-
-        Using book As New XLWorkbook(fileName)
+        Using book As XLWorkbook = ExportWorkbook(True, db.GetOrganizations(), db)
             Assert.Equal({"青空スイミング", "海辺水泳クラブ"}, book.Worksheets.Select(Function(sheet) sheet.Name))
             Dim club = book.Worksheet(1).CellsUsed().Select(Function(cell) cell.GetString()).ToList()
             For Each text As String In {"選手別", "種目別", "リレー競技", "エントリー選手一覧", "フリーリレー", "4x50m", "4x100m", "山田 太郎", "2:30.00"}
@@ -88,10 +77,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub HtmlIndexLinksEveryClubAndEachPageHoldsItsOwnRows()
-        Dim db As New DatabaseManager(SampleMeet())
-        Dim folder As String = NewFolder()
-        Dim exporter As New HtmlExporter("第10回市民水泳大会", True)
-        exporter.Export(db.GetOrganizations(), New DataView(db.GetEntries()), New DataView(db.GetRelays()), New DataView(db.GetAthletes()), folder)
+        Dim folder As String = ExportHtml(True, SampleMeet())
 
         Dim read = Function(name As String) WebUtility.HtmlDecode(File.ReadAllText(Path.Combine(folder, name)))
         Dim index As String = read("index.html")
