@@ -143,7 +143,9 @@ Public Class frmSelectMDB
                 MyOleDbDataReader.Close()
                 MyOleDbConnection.Close()
             Catch ex As Exception
-
+                ' A file whose 大会設定 can't be read is left out, and its connection is closed so
+                ' that the next file can still set ConnectionString.
+                MyOleDbConnection.Close()
             End Try
 
         Next foundFile

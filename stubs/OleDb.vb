@@ -10,8 +10,21 @@ Namespace Global.System.Data.OleDb
     Public Class OleDbConnection
         Implements IDisposable
 
-        Public Property ConnectionString As String
+        Private text As String
         Friend Inner As SqliteConnection
+
+        ''' <summary>
+        ''' As with Jet, the string can't be changed while the connection is open.
+        ''' </summary>
+        Public Property ConnectionString As String
+            Get
+                Return text
+            End Get
+            Set(value As String)
+                If Inner IsNot Nothing Then Throw New InvalidOperationException("接続が開いている間は ConnectionString を変更できません。")
+                text = value
+            End Set
+        End Property
 
         Public Sub New()
         End Sub

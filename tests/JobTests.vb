@@ -12,6 +12,7 @@ Public Class JobTests
         CreateMeet(Path.Combine(folder, "swim01.mdb"))
         CreateMeet(Path.Combine(folder, "swim05.mdb"), "UPDATE 大会設定 SET 大会名１ = ''")
         CreateMeet(Path.Combine(folder, "swimab.mdb"))
+        CreateMeet(Path.Combine(folder, "swim03.mdb"), "DROP TABLE 大会設定")
         EntryChecker.My.Settings.ResultFile = folder
 
         Using form As New frmSelectMDB()
