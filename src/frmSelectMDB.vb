@@ -160,7 +160,8 @@ Public Class frmSelectMDB
 
         '    ▼ヒットテストする
         Dim hti As DataGridView.HitTestInfo = DataGridView1.HitTest(e.X, e.Y)
-        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        ' Only a double-click on a row opens it, not one on the column headers or the empty area.
+        If hti.RowIndex < 0 OrElse DataGridView1.CurrentRow Is Nothing Then Exit Sub
         My.Settings.ResultDataFileName = DataGridView1.CurrentRow.Cells("File").Value.ToString 'Mdbファイル名を取得
 
         MainForm.Show() '大会データベースを開く
