@@ -154,7 +154,7 @@ Public Class ExcelExporter
     End Sub
 
     Private Sub WritePlayerSection(sheet As IXLWorksheet, dvK As DataView, orgData As DataRow, ByRef Row As Integer)
-        DataConverter.FilterAndSort(dvK, DataHelpers.SafeGetString(orgData, "登録団体"), "性別,生年月日,種目ID,距離ID")
+        DataConverter.FilterAndSort(dvK, DataHelpers.SafeGetString(orgData, "登録団体"), "性別,生年月日,氏名,種目ID,距離ID")
         WriteSectionTitle(sheet, "選手別", Row)
         WritePlayerData(sheet, dvK, Row)
     End Sub

@@ -112,7 +112,7 @@ Public Class HtmlExporter
     End Sub
 
     Private Sub WritePlayerSection(ByVal sw As StreamWriter, ByVal dvK As DataView, ByVal orgName As String)
-        Call DataConverter.FilterAndSort(dvK, orgName, "性別,生年月日,種目ID,距離ID")
+        Call DataConverter.FilterAndSort(dvK, orgName, "性別,生年月日,氏名,種目ID,距離ID")
         sw.WriteLine("<div class='section'>")
         sw.WriteLine("<h2 class='section-title'><span class='section-icon'>&#128100;</span> 選手別</h2>")
         ' Shading changes whenever 氏名 differs from the previous row, so a swimmer's consecutive
