@@ -5,7 +5,8 @@ Module Module_Sub
     Public cn As New SqlClient.SqlConnection
     Public cmd As New SqlClient.SqlCommand
     Public Sub SetConnectionString(ServerName As String)
-        cn.ConnectionString = "Server=" & ServerName & ";User ID=Sw;Password=;Database=Sw"
+        ' The builder quotes the typed name, so it stays the server name and adds no other keys.
+        cn.ConnectionString = (New SqlClient.SqlConnectionStringBuilder With {.DataSource = ServerName, .UserID = "Sw", .Password = "", .InitialCatalog = "Sw"}).ConnectionString
     End Sub
     ''' <summary>
     ''' Always clears errorMessage first, so a caller never sees a message left over from an earlier
