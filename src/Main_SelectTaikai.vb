@@ -68,16 +68,15 @@ Public Class Main_SelectTaikai
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Me.Visible = False
-        Dim result As System.Windows.Forms.DialogResult
         Using frm As New Main_ServerSelect
-            result = frm.ShowDialog()
+            frm.ShowDialog()
         End Using
         Me.Visible = True
-        ' OK comes only from the dialog's finish button, which is enabled only after a successful
-        ' check.
-        If result = DialogResult.OK Then
-            RefleshTaikai()
-        End If
+        ' The dialog saves the setting after each successful check, even when it is then closed
+        ' without the finish button, and cn keeps the last name tried, so the list is always
+        ' reloaded from the saved server.
+        SetConnectionString(My.Settings.V6Servername)
+        RefleshTaikai()
     End Sub
 
     Private Sub DgvTaikai_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles dgvTaikai.MouseDoubleClick
