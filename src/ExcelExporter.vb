@@ -171,9 +171,7 @@ Public Class ExcelExporter
         Dim intLine As Integer = If(blnExistClass, 7, 6)
         Dim rowCount As Integer = 0
 
-        For Each drv As Object In dvK
-            Dim drK As DataRowView = CType(drv, DataRowView)
-
+        For Each drK As DataRowView In dvK
             Dim newSex As Integer = DataHelpers.SafeGetInt(drK, "性別", 0)
             If newSex <> intSexWork Then
                 WritePlayerHeader(sheet, drK, Row, intLine)
@@ -287,9 +285,7 @@ Public Class ExcelExporter
         Dim intLine As Integer = If(blnExistClass, 7, 6)
         Dim rowCount As Integer = 0
 
-        For Each drv As Object In dvK
-            Dim drK As DataRowView = CType(drv, DataRowView)
-
+        For Each drK As DataRowView In dvK
             Dim newSex As Integer = DataHelpers.SafeGetInt(drK, "性別", 0)
             If newSex <> intSexWork Then
                 WriteEventHeader(sheet, drK, Row, intLine)
@@ -398,9 +394,7 @@ Public Class ExcelExporter
         Dim intLine As Integer = If(blnExistClass, 5, 4)
         Dim rowCount As Integer = 0
 
-        For Each drv As Object In dvR
-            Dim drR As DataRowView = CType(drv, DataRowView)
-
+        For Each drR As DataRowView In dvR
             Dim newSex As Integer = DataHelpers.SafeGetInt(drR, "性別", 0)
             If newSex <> intSexWork Then
                 WriteRelayHeader(sheet, drR, Row, intLine)
@@ -503,9 +497,7 @@ Public Class ExcelExporter
         Dim listNo As Integer = 0
         Dim rowCount As Integer = 0
 
-        For Each drv As Object In dvS
-            Dim drS As DataRowView = CType(drv, DataRowView)
-
+        For Each drS As DataRowView In dvS
             listNo += 1
 
             Dim columnIndex As Integer = 1

@@ -41,7 +41,7 @@ Public Class HtmlExporter
         ' writes, so both must build the name the same way.
         WriteIndexFile(dtD, outputPath)
 
-        For Each row As Object In dtD.Rows
+        For Each row As DataRow In dtD.Rows
             Dim key As String = DataHelpers.SafeGetString(row, "登録団体")
             Dim fileName As String = Path.Combine(outputPath, key & ".html")
 
@@ -64,7 +64,7 @@ Public Class HtmlExporter
 
             sw.WriteLine("<div class='organizations-container'>")
 
-            For Each row As Object In dtD.Rows
+            For Each row As DataRow In dtD.Rows
                 Dim orgKey As String = DataHelpers.SafeGetString(row, "登録団体")
                 Dim orgName As String = DataHelpers.SafeGetString(row, "所属名")
                 Dim fileName As String = orgKey & ".html"
@@ -207,7 +207,7 @@ Public Class HtmlExporter
         Dim prevGroupKey As String = ""
         For Each row As DataRowView In dv
             counter += 1
-            Dim groupKey As String = groupKeyFunc(row).ToString
+            Dim groupKey As String = groupKeyFunc(row)
             ' With startBgIndex 0, the first non-empty key moves bgIndex to 1 (plain), the next
             ' group to 2 (shaded), and so on. If the first key is empty, bgIndex stays 0 and the
             ' first rows are shaded.

@@ -54,7 +54,7 @@ Public Class Main_ServerSelect
     Private Sub ServerSelect_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         ' Retests a saved name at once. The saved name already carries the instance suffix, so no
         ' second suffix is added.
-        If My.Settings.V6Servername.ToString.Length > 0 Then
+        If My.Settings.V6Servername.Length > 0 Then
             TbxServerName.Text = My.Settings.V6Servername
             CheckServerConnection_Click(sender, e)
         End If

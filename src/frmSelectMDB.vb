@@ -27,7 +27,7 @@ Public Class frmSelectMDB
         With DataGridView1.Columns("File")
             .Visible = False
         End With
-        lblSelectedDirectory.Text = My.Settings.ResultFile.ToString
+        lblSelectedDirectory.Text = My.Settings.ResultFile
         Call ChangeData()
 
     End Sub
@@ -67,7 +67,7 @@ Public Class frmSelectMDB
 
         Dim MyOleDbConnection As New OleDbConnection()
         Dim MyOleDbDataReader As OleDbDataReader
-        Dim MyOleDbCommand As New OleDbCommand
+        Dim MyOleDbCommand As OleDbCommand
         DataGridView1.Rows.Clear() 'データグリッドビューを初期化
         '    ▼データベースに接続
         If My.Computer.FileSystem.DirectoryExists(lblSelectedDirectory.Text) = False Then
