@@ -24,7 +24,7 @@ Public Class ExcelExporter
     Private Sub ConfigureWorkbook()
         ' Set through the type, not through this workbook instance. Each sheet's font is set again
         ' in ConfigurePageSetup.
-        XLWorkbook.DefaultStyle.Font.FontName = "ＭＳ Ｐ明朝"
+        XLWorkbook.DefaultStyle.Font.FontName = AppConstants.EXCEL_DEFAULT_FONT
         XLWorkbook.DefaultStyle.Alignment.Vertical = XLAlignmentVerticalValues.Center
     End Sub
 
@@ -80,8 +80,8 @@ Public Class ExcelExporter
 
     Private Sub ConfigurePageSetup(sheet As IXLWorksheet, orgData As DataRow)
         With sheet
-            .Style.Font.FontSize = 11
-            .Style.Font.FontName = "ＭＳ ゴシック"
+            .Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
+            .Style.Font.FontName = AppConstants.EXCEL_HEADER_FONT
         End With
 
         Dim pageSetup As IXLPageSetup = sheet.PageSetup
@@ -116,7 +116,7 @@ Public Class ExcelExporter
         range.Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
         range.Style.Font.FontColor = XLColor.White
         range.Style.Font.Bold = True
-        range.Style.Font.FontSize = 11
+        range.Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
         range.Style.Border.TopBorder = XLBorderStyleValues.Thin
         range.Style.Border.BottomBorder = XLBorderStyleValues.Thin
         range.Style.Border.LeftBorder = XLBorderStyleValues.Thin
@@ -135,7 +135,7 @@ Public Class ExcelExporter
 
         ' Puts the date in the last column of the player and event tables, so right alignment
         ' lines it up with their right edge.
-        Dim dateCellColumn As Integer = If(blnExistClass, 7, 6)
+        Dim dateCellColumn As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
         Dim dateCell As IXLCell = sheet.Cell(Row, dateCellColumn)
         dateCell.Value = Today.ToLongDateString()
         dateCell.Style.Font.Bold = True
@@ -168,7 +168,7 @@ Public Class ExcelExporter
         Dim strSecWork As String = ""
         ' The last table column is 6, or 7 with the class column. It bounds the fill and the
         ' borders of every row.
-        Dim intLine As Integer = If(blnExistClass, 7, 6)
+        Dim intLine As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
         Dim rowCount As Integer = 0
 
         For Each drK As DataRowView In dvK
@@ -262,7 +262,7 @@ Public Class ExcelExporter
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
-            .Style.Font.FontSize = 11
+            .Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
             .Style.Border.TopBorder = XLBorderStyleValues.Thin
             .Style.Border.BottomBorder = XLBorderStyleValues.Thin
             .Style.Border.LeftBorder = XLBorderStyleValues.Thin
@@ -282,7 +282,7 @@ Public Class ExcelExporter
     Private Sub WriteEventData(sheet As IXLWorksheet, dvK As DataView, ByRef Row As Integer)
         Dim intSexWork As Integer = 0
         Dim strSecWork As String = ""
-        Dim intLine As Integer = If(blnExistClass, 7, 6)
+        Dim intLine As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
         Dim rowCount As Integer = 0
 
         For Each drK As DataRowView In dvK
@@ -364,7 +364,7 @@ Public Class ExcelExporter
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
-            .Style.Font.FontSize = 11
+            .Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
             .Style.Border.TopBorder = XLBorderStyleValues.Thin
             .Style.Border.BottomBorder = XLBorderStyleValues.Thin
             .Style.Border.LeftBorder = XLBorderStyleValues.Thin
@@ -451,7 +451,7 @@ Public Class ExcelExporter
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
-            .Style.Font.FontSize = 11
+            .Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
             .Style.Border.TopBorder = XLBorderStyleValues.Thin
             .Style.Border.BottomBorder = XLBorderStyleValues.Thin
             .Style.Border.LeftBorder = XLBorderStyleValues.Thin
@@ -483,7 +483,7 @@ Public Class ExcelExporter
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
-            .Style.Font.FontSize = 11
+            .Style.Font.FontSize = AppConstants.EXCEL_HEADER_FONT_SIZE
             .Style.Border.TopBorder = XLBorderStyleValues.Thin
             .Style.Border.BottomBorder = XLBorderStyleValues.Thin
             .Style.Border.LeftBorder = XLBorderStyleValues.Thin

@@ -90,7 +90,7 @@ Public Class frmSelectMDB
                 MyOleDbCommand = MyOleDbConnection.CreateCommand
 
                 '    ▼MDBを読み込み用クエリを処理
-                MyOleDbCommand.CommandText = "SELECT 大会設定.* FROM 大会設定"
+                MyOleDbCommand.CommandText = AppConstants.SQL_GET_CONFERENCE_SETTINGS
                 MyOleDbDataReader = MyOleDbCommand.ExecuteReader()
 
                 '    ▼MDB を読み込み
