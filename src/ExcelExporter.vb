@@ -168,13 +168,13 @@ Public Class ExcelExporter
         Dim strSecWork As String = ""
         ' The last table column is 6, or 7 with the class column. It bounds the fill and the
         ' borders of every row.
-        Dim intLine As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
+        Dim intLastColumn As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
         Dim rowCount As Integer = 0
 
         For Each drK As DataRowView In dvK
             Dim newSex As Integer = DataHelpers.SafeGetInt(drK, "性別", 0)
             If newSex <> intSexWork Then
-                WritePlayerHeader(sheet, drK, Row, intLine)
+                WritePlayerHeader(sheet, drK, Row, intLastColumn)
 
                 intSexWork = newSex
                 Row += 1
@@ -189,7 +189,7 @@ Public Class ExcelExporter
                 If strSecWork <> "" Then
                     ' A top border is drawn only between two athletes, never above the first one
                     ' in a sex block.
-                    sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.TopBorder = XLBorderStyleValues.Thin
+                    sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.TopBorder = XLBorderStyleValues.Thin
                 End If
                 strSecWork = newSection
                 ' Striping restarts at each athlete, so the first row of every athlete is shaded.
@@ -224,10 +224,10 @@ Public Class ExcelExporter
             End If
 
             Dim bgColor As XLColor = If(rowCount Mod 2 = 0, XLColor.FromArgb(240, 244, 248), XLColor.White)
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Fill.BackgroundColor = bgColor
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.RightBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Fill.BackgroundColor = bgColor
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.RightBorder = XLBorderStyleValues.Thin
 
             Row += 1
             rowCount += 1
@@ -236,10 +236,10 @@ Public Class ExcelExporter
 
     ''' <summary>
     ''' Row is passed by value, so the caller advances past the header itself. The header spans
-    ''' column 1 to intLine, while data rows start at column 2, leaving column 1 for the sex label
-    ''' only.
+    ''' column 1 to intLastColumn, while data rows start at column 2, leaving column 1 for the sex
+    ''' label only.
     ''' </summary>
-    Private Sub WritePlayerHeader(sheet As IXLWorksheet, drK As DataRowView, Row As Integer, intLine As Integer)
+    Private Sub WritePlayerHeader(sheet As IXLWorksheet, drK As DataRowView, Row As Integer, intLastColumn As Integer)
         sheet.Cell(Row, 1).Value = AppConstants.SexDisplay(DataHelpers.SafeGetInt(drK, "性別", 0))
         sheet.Cell(Row, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         sheet.Cell(Row, 2).Value = "氏名"
@@ -258,7 +258,7 @@ Public Class ExcelExporter
             sheet.Cell(Row, 7).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         End If
 
-        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLine))
+        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLastColumn))
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
@@ -282,13 +282,13 @@ Public Class ExcelExporter
     Private Sub WriteEventData(sheet As IXLWorksheet, dvK As DataView, ByRef Row As Integer)
         Dim intSexWork As Integer = 0
         Dim strSecWork As String = ""
-        Dim intLine As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
+        Dim intLastColumn As Integer = If(blnExistClass, AppConstants.EXCEL_CLASS_COLUMNS, AppConstants.EXCEL_DEFAULT_COLUMNS)
         Dim rowCount As Integer = 0
 
         For Each drK As DataRowView In dvK
             Dim newSex As Integer = DataHelpers.SafeGetInt(drK, "性別", 0)
             If newSex <> intSexWork Then
-                WriteEventHeader(sheet, drK, Row, intLine)
+                WriteEventHeader(sheet, drK, Row, intLastColumn)
 
                 intSexWork = newSex
                 Row += 1
@@ -301,7 +301,7 @@ Public Class ExcelExporter
             Dim newSection As String = DataHelpers.SafeGetString(drK, "種目") & DataHelpers.SafeGetString(drK, "距離")
             If strSecWork <> newSection Then
                 If strSecWork <> "" Then
-                    sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.TopBorder = XLBorderStyleValues.Thin
+                    sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.TopBorder = XLBorderStyleValues.Thin
                 End If
                 strSecWork = newSection
                 rowCount = 0
@@ -331,17 +331,17 @@ Public Class ExcelExporter
             End If
 
             Dim bgColor As XLColor = If(rowCount Mod 2 = 0, XLColor.FromArgb(240, 244, 248), XLColor.White)
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Fill.BackgroundColor = bgColor
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.RightBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Fill.BackgroundColor = bgColor
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.RightBorder = XLBorderStyleValues.Thin
 
             Row += 1
             rowCount += 1
         Next
     End Sub
 
-    Private Sub WriteEventHeader(sheet As IXLWorksheet, drK As DataRowView, Row As Integer, intLine As Integer)
+    Private Sub WriteEventHeader(sheet As IXLWorksheet, drK As DataRowView, Row As Integer, intLastColumn As Integer)
         sheet.Cell(Row, 1).Value = AppConstants.SexDisplay(DataHelpers.SafeGetInt(drK, "性別", 0))
         sheet.Cell(Row, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         sheet.Cell(Row, 2).Value = "種目"
@@ -360,7 +360,7 @@ Public Class ExcelExporter
             sheet.Cell(Row, 7).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         End If
 
-        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLine))
+        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLastColumn))
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True
@@ -391,13 +391,13 @@ Public Class ExcelExporter
         ' and resets only at a sex change.
         Dim intSexWork As Integer = 0
         ' The relay table has three data columns (2–4), plus the class column 5 when enabled.
-        Dim intLine As Integer = If(blnExistClass, 5, 4)
+        Dim intLastColumn As Integer = If(blnExistClass, 5, 4)
         Dim rowCount As Integer = 0
 
         For Each drR As DataRowView In dvR
             Dim newSex As Integer = DataHelpers.SafeGetInt(drR, "性別", 0)
             If newSex <> intSexWork Then
-                WriteRelayHeader(sheet, drR, Row, intLine)
+                WriteRelayHeader(sheet, drR, Row, intLastColumn)
 
                 intSexWork = newSex
                 Row += 1
@@ -422,17 +422,17 @@ Public Class ExcelExporter
             End If
 
             Dim bgColor As XLColor = If(rowCount Mod 2 = 0, XLColor.FromArgb(240, 244, 248), XLColor.White)
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Fill.BackgroundColor = bgColor
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
-            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLine)).Style.Border.RightBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Fill.BackgroundColor = bgColor
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.BottomBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.LeftBorder = XLBorderStyleValues.Thin
+            sheet.Range(sheet.Cell(Row, 2), sheet.Cell(Row, intLastColumn)).Style.Border.RightBorder = XLBorderStyleValues.Thin
 
             Row += 1
             rowCount += 1
         Next
     End Sub
 
-    Private Sub WriteRelayHeader(sheet As IXLWorksheet, drR As DataRowView, Row As Integer, intLine As Integer)
+    Private Sub WriteRelayHeader(sheet As IXLWorksheet, drR As DataRowView, Row As Integer, intLastColumn As Integer)
         sheet.Cell(Row, 1).Value = AppConstants.SexDisplay(DataHelpers.SafeGetInt(drR, "性別", 0))
         sheet.Cell(Row, 1).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         sheet.Cell(Row, 2).Value = "種目"
@@ -447,7 +447,7 @@ Public Class ExcelExporter
             sheet.Cell(Row, 5).Style.Alignment.Horizontal = XLAlignmentHorizontalValues.Center
         End If
 
-        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLine))
+        With sheet.Range(sheet.Cell(Row, 1), sheet.Cell(Row, intLastColumn))
             .Style.Fill.BackgroundColor = XLColor.FromArgb(102, 126, 234)
             .Style.Font.FontColor = XLColor.White
             .Style.Font.Bold = True

@@ -88,9 +88,8 @@ Public Class HtmlExporter
                                       ByVal dvS As DataView)
         ' Page title joins the two values with a full-width dash, e.g. "A01－Sample Club".
         Dim orgExpression As String = $"{DataHelpers.SafeGetString(orgRow, "登録団体")}－{DataHelpers.SafeGetString(orgRow, "所属名")}"
-        ' Despite its name, orgName holds the 登録団体 value, the same key that names the file. All
-        ' four sections filter on it.
-        Dim orgName As String = DataHelpers.SafeGetString(orgRow, "登録団体")
+        ' The 登録団体 value is the same key that names the file. All four sections filter on it.
+        Dim orgKey As String = DataHelpers.SafeGetString(orgRow, "登録団体")
 
         Using sw As New StreamWriter(fileName, False, New UTF8Encoding(True))
             WriteHtmlHeader(sw, orgExpression)
@@ -102,17 +101,17 @@ Public Class HtmlExporter
 
             ' The player and event sections share dvK. Each one calls FilterAndSort with its own
             ' sort order before reading, so neither depends on what the other left behind.
-            WritePlayerSection(sw, dvK, orgName)
-            WriteEventSection(sw, dvK, orgName)
-            WriteRelaySection(sw, dvR, orgName)
-            WriteEntryListSection(sw, dvS, orgName)
+            WritePlayerSection(sw, dvK, orgKey)
+            WriteEventSection(sw, dvK, orgKey)
+            WriteRelaySection(sw, dvR, orgKey)
+            WriteEntryListSection(sw, dvS, orgKey)
 
             WriteHtmlFooter(sw)
         End Using
     End Sub
 
-    Private Sub WritePlayerSection(ByVal sw As StreamWriter, ByVal dvK As DataView, ByVal orgName As String)
-        Call DataConverter.FilterAndSort(dvK, orgName, "性別,生年月日,氏名,種目ID,距離ID")
+    Private Sub WritePlayerSection(ByVal sw As StreamWriter, ByVal dvK As DataView, ByVal orgKey As String)
+        Call DataConverter.FilterAndSort(dvK, orgKey, "性別,生年月日,氏名,種目ID,距離ID")
         sw.WriteLine("<div class='section'>")
         sw.WriteLine("<h2 class='section-title'><span class='section-icon'>&#128100;</span> 選手別</h2>")
         ' Shading changes whenever 氏名 differs from the previous row, so a swimmer's consecutive
@@ -123,8 +122,8 @@ Public Class HtmlExporter
         sw.WriteLine("</div>")
     End Sub
 
-    Private Sub WriteEventSection(ByVal sw As StreamWriter, ByVal dvK As DataView, ByVal orgName As String)
-        Call DataConverter.FilterAndSort(dvK, orgName, "性別,種目ID,距離ID,生年月日")
+    Private Sub WriteEventSection(ByVal sw As StreamWriter, ByVal dvK As DataView, ByVal orgKey As String)
+        Call DataConverter.FilterAndSort(dvK, orgKey, "性別,種目ID,距離ID,生年月日")
         sw.WriteLine("<div class='section'>")
         sw.WriteLine("<h2 class='section-title'><span class='section-icon'>&#127946;</span> 種目別</h2>")
         WriteSectionTable(sw, dvK, New String() {"No", "性別", "種目", "距離", "氏名", "学種", "ｴﾝﾄﾘｰﾀｲﾑ"},
@@ -133,9 +132,9 @@ Public Class HtmlExporter
         sw.WriteLine("</div>")
     End Sub
 
-    Private Sub WriteRelaySection(ByVal sw As StreamWriter, ByVal dvR As DataView, ByVal orgName As String)
+    Private Sub WriteRelaySection(ByVal sw As StreamWriter, ByVal dvR As DataView, ByVal orgKey As String)
         ' Events sort descending within each sex. Distances sort ascending.
-        Call DataConverter.FilterAndSort(dvR, orgName, "性別,種目 DESC,距離")
+        Call DataConverter.FilterAndSort(dvR, orgKey, "性別,種目 DESC,距離")
         ' The relay section is left out entirely when the team has no relay rows. The other
         ' sections always write a table, even an empty one.
         If dvR.Count = 0 Then Return
@@ -147,8 +146,8 @@ Public Class HtmlExporter
         sw.WriteLine("</div>")
     End Sub
 
-    Private Sub WriteEntryListSection(ByVal sw As StreamWriter, ByVal dvS As DataView, ByVal orgName As String)
-        Call DataConverter.FilterAndSort(dvS, orgName, "選手番号")
+    Private Sub WriteEntryListSection(ByVal sw As StreamWriter, ByVal dvS As DataView, ByVal orgKey As String)
+        Call DataConverter.FilterAndSort(dvS, orgKey, "選手番号")
         sw.WriteLine("<div class='section'>")
         sw.WriteLine("<h2 class='section-title'><span class='section-icon'>&#128203;</span> エントリー選手</h2>")
         WriteSectionTable(sw, dvS, New String() {"No", "性別", "氏名", "学種"},
