@@ -25,7 +25,7 @@ Partial Class frmSelectMDB
         Me.btnSelectDirectory = New System.Windows.Forms.Button()
         Me.lblSelectedDirectory = New System.Windows.Forms.Label()
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
-        Me.btnClose = New System.Windows.Forms.Button()
+        Me.btnSelect = New System.Windows.Forms.Button()
         Me.btnCancel = New System.Windows.Forms.Button()
         Me.FolderBrowserDialog1 = New System.Windows.Forms.FolderBrowserDialog()
         CType(Me.DataGridView1, System.ComponentModel.ISupportInitialize).BeginInit()
@@ -75,7 +75,7 @@ Partial Class frmSelectMDB
         Me.TableLayoutPanel1.ColumnCount = 2
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 50.0!))
-        Me.TableLayoutPanel1.Controls.Add(Me.btnClose, 0, 0)
+        Me.TableLayoutPanel1.Controls.Add(Me.btnSelect, 0, 0)
         Me.TableLayoutPanel1.Controls.Add(Me.btnCancel, 1, 0)
         Me.TableLayoutPanel1.Location = New System.Drawing.Point(439, 421)
         Me.TableLayoutPanel1.Name = "TableLayoutPanel1"
@@ -84,14 +84,14 @@ Partial Class frmSelectMDB
         Me.TableLayoutPanel1.Size = New System.Drawing.Size(154, 33)
         Me.TableLayoutPanel1.TabIndex = 4
         '
-        'btnClose
+        'btnSelect
         '
-        Me.btnClose.Location = New System.Drawing.Point(3, 3)
-        Me.btnClose.Name = "btnClose"
-        Me.btnClose.Size = New System.Drawing.Size(71, 23)
-        Me.btnClose.TabIndex = 0
-        Me.btnClose.Text = "選択"
-        Me.btnClose.UseVisualStyleBackColor = True
+        Me.btnSelect.Location = New System.Drawing.Point(3, 3)
+        Me.btnSelect.Name = "btnSelect"
+        Me.btnSelect.Size = New System.Drawing.Size(71, 23)
+        Me.btnSelect.TabIndex = 0
+        Me.btnSelect.Text = "選択"
+        Me.btnSelect.UseVisualStyleBackColor = True
         '
         'btnCancel
         '
@@ -125,7 +125,7 @@ Partial Class frmSelectMDB
     Friend WithEvents btnSelectDirectory As Button
     Friend WithEvents lblSelectedDirectory As Label
     Friend WithEvents TableLayoutPanel1 As TableLayoutPanel
-    Friend WithEvents btnClose As Button
+    Friend WithEvents btnSelect As Button
     Friend WithEvents btnCancel As Button
     Friend WithEvents FolderBrowserDialog1 As FolderBrowserDialog
 End Class

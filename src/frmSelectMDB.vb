@@ -44,7 +44,7 @@ Public Class frmSelectMDB
     End Sub
 
 
-    Private Sub BtnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
+    Private Sub BtnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
         Try
             ' With no current row this throws; the error is swallowed and the form closes without
             ' opening the main window.
@@ -63,7 +63,7 @@ Public Class frmSelectMDB
     End Sub
 
     Private Sub ChangeData()
-        Dim IntCount As Integer
+        Dim IntTaikaiNo As Integer
 
         Dim MyOleDbConnection As New OleDbConnection()
         Dim MyOleDbDataReader As OleDbDataReader
@@ -98,12 +98,12 @@ Public Class frmSelectMDB
                 If MyOleDbDataReader.HasRows Then
                     ' Only the first row of 大会設定 is read.
                     MyOleDbDataReader.Read()
-                    Dim strKaisaichi As String = DataHelpers.SafeGetString(MyOleDbDataReader, "大会名１")
+                    Dim str大会名 As String = DataHelpers.SafeGetString(MyOleDbDataReader, "大会名１")
 
-                    If strKaisaichi.Length > 0 Then
+                    If str大会名.Length > 0 Then
                         '    ▼ファイル名が数字である→年度が設定されている
                         If IsNumeric(foundFile.Substring(foundFile.LastIndexOf(".") - 2, 2)) Then
-                            IntCount = foundFile.Substring(foundFile.LastIndexOf(".") - 2, 2)              '大会番号の設定
+                            IntTaikaiNo = foundFile.Substring(foundFile.LastIndexOf(".") - 2, 2)              '大会番号の設定
                             '始期間
                             Dim StartDate As Date
                             '終了期間
@@ -129,7 +129,7 @@ Public Class frmSelectMDB
                             Try
                                 ' The number is padded to two digits so the text sort below is
                                 ' numeric, with "05" before "12".
-                                DataGridView1.Rows.Add(IntCount.ToString("00"), strKaisaichi, Kikan, foundFile)
+                                DataGridView1.Rows.Add(IntTaikaiNo.ToString("00"), str大会名, Kikan, foundFile)
                                 My.Application.DoEvents()
                             Catch ex As Exception
                                 MyOleDbDataReader.Close()

@@ -31,7 +31,7 @@ Public Class JobTests
 
         Dim form As New frmSelectMDB()
         form.Show()
-        form.btnClose.PerformClick()
+        form.btnSelect.PerformClick()
         Assert.Equal(meet, EntryChecker.My.Settings.ResultDataFileName)
         Assert.True(form.IsDisposed)
         Dim main As MainForm = Application.OpenForms.OfType(Of MainForm)().Single()
@@ -41,7 +41,7 @@ Public Class JobTests
         EntryChecker.My.Settings.ResultFile = NewFolder()
         Dim empty As New frmSelectMDB()
         empty.Show()
-        empty.btnClose.PerformClick()
+        empty.btnSelect.PerformClick()
         Assert.True(empty.IsDisposed)
         Assert.Empty(Application.OpenForms.OfType(Of MainForm)())
     End Sub
