@@ -132,9 +132,9 @@ Public Class MainForm
     ''' Excel形式でエントリー確認用の一覧を作成する
     ''' </summary>
     ''' <param name="organizationsTable">団体情報テーブル</param>
-    ''' <param name="entriesTable">チームエントリーテーブル</param>
+    ''' <param name="entriesTable">個人エントリーテーブル</param>
     ''' <param name="relaysTable">リレーエントリーテーブル</param>
-    ''' <param name="athletesTable">個人エントリーテーブル</param>
+    ''' <param name="athletesTable">選手テーブル</param>
     ''' <param name="hasClassification">クラス分けフラグ</param>
     Private Sub ExportToExcel(organizationsTable As DataTable, entriesTable As DataTable,
                              relaysTable As DataTable, athletesTable As DataTable, hasClassification As Boolean)
@@ -198,9 +198,9 @@ Public Class MainForm
     ''' HTML形式でエントリー確認用の一覧を作成する
     ''' </summary>
     ''' <param name="organizationsTable">団体情報テーブル</param>
-    ''' <param name="entriesTable">チームエントリーテーブル</param>
+    ''' <param name="entriesTable">個人エントリーテーブル</param>
     ''' <param name="relaysTable">リレーエントリーテーブル</param>
-    ''' <param name="athletesTable">個人エントリーテーブル</param>
+    ''' <param name="athletesTable">選手テーブル</param>
     ''' <param name="hasClassification">クラス分けフラグ</param>
     Private Sub ExportToHtml(organizationsTable As DataTable, entriesTable As DataTable,
                             relaysTable As DataTable, athletesTable As DataTable, hasClassification As Boolean)
